@@ -27,7 +27,7 @@ New Text.RegularExpressions.Regex( _
     '-------------------------------------
     Public Function Start() As Object
         Dim e As Exception
-        Config = Configuration.ConfigurationSettings.AppSettings
+        Config = System.Configuration.ConfigurationSettings.AppSettings
         ' Return codes: 0 ready, 1 no settings, 2 key missing, 3 key invalid, 4 client or address
         ' failed. Codes 1 to 3 come back only if showing the message throws; once the box is
         ' shown, Start ends returning Nothing.
