@@ -1,0 +1,104 @@
+Imports System.Configuration
+Imports System.Net
+Imports System.Net.Sockets
+Imports Xunit
+
+' Runs with no display: the library's message boxes then throw, and Start returns its code.
+Public Class NET_SenderTests
+
+    ' The receiving end, on the address and port that App.config gives.
+    Private Function Listen() As TcpListener
+        Dim Listener As New TcpListener(IPAddress.Parse(ConfigurationManager.AppSettings("IP")), CInt(ConfigurationManager.AppSettings("PORT")))
+        Listener.Start()
+        Return Listener
+    End Function
+
+    ' Start and TCP_Connect as Form1 calls them; returns the stream that the listener accepted.
+    Private Function Connect(ByVal Sender1 As TCP_SENDER1.NET_Sender, ByVal Listener As TcpListener) As NetworkStream
+        Assert.Equal(0, Sender1.Start)
+        Assert.Equal(0, Sender1.TCP_Connect())
+        Dim Stream = Listener.AcceptTcpClient().GetStream()
+        Stream.ReadTimeout = 5000
+        Return Stream
+    End Function
+
+    <Fact> Public Sub StartWithGoodSettingsReturnsZero()
+        Assert.Equal(0, New TCP_SENDER1.NET_Sender().Start)
+    End Sub
+
+    <Fact> Public Sub ConnectReachesTheListener()
+        Dim Listener = Listen()
+        Dim Sender1 As New TCP_SENDER1.NET_Sender
+        Try
+            Assert.True(Connect(Sender1, Listener).CanRead)
+        Finally
+            Sender1.Abort()
+            Listener.Stop()
+        End Try
+    End Sub
+
+    <Fact> Public Sub WriteSendsFourLittleEndianBytes()
+        Dim Listener = Listen()
+        Dim Sender1 As New TCP_SENDER1.NET_Sender
+        Try
+            Dim Stream = Connect(Sender1, Listener)
+            Assert.Equal(0, Sender1.TCP_Write(1))
+            Assert.Equal(0, Sender1.TCP_Write(258))
+            Dim Received(7) As Byte
+            Dim Count = 0
+            Do While Count < 8
+                Count += Stream.Read(Received, Count, 8 - Count)
+            Loop
+            Assert.Equal(New Byte() {1, 0, 0, 0, 2, 1, 0, 0}, Received)
+        Finally
+            Sender1.Abort()
+            Listener.Stop()
+        End Try
+    End Sub
+
+    <Fact> Public Sub AbortClosesTheLink()
+        Dim Listener = Listen()
+        Dim Sender1 As New TCP_SENDER1.NET_Sender
+        Try
+            Dim Stream = Connect(Sender1, Listener)
+            Sender1.Abort()
+            Assert.Equal(0, Stream.Read(New Byte(3) {}, 0, 4))
+            Assert.Equal(1, Sender1.TCP_Write(1))
+        Finally
+            Listener.Stop()
+        End Try
+    End Sub
+
+    <Fact> Public Sub ConnectAndWriteOutOfOrderReturnOne()
+        Dim Sender1 As New TCP_SENDER1.NET_Sender
+        Assert.Equal(1, Sender1.TCP_Connect())
+        Assert.Equal(1, Sender1.TCP_Write(1))
+    End Sub
+
+    ' Mono's RefreshSection reloads nothing, so each case runs Start in an AppDomain of its own
+    ' whose configuration file holds the case's IP and PORT.
+    Private Shared Sub StartInThisDomain()
+        AppDomain.CurrentDomain.SetData("Result", New TCP_SENDER1.NET_Sender().Start)
+    End Sub
+
+    Private Function StartWith(ByVal IP As String, ByVal Port As String) As Object
+        Dim Setup As New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = IO.Path.GetTempFileName()}
+        IO.File.WriteAllText(Setup.ConfigurationFile, "<configuration><appSettings><add key=""IP"" value=""" & IP & """/><add key=""PORT"" value=""" & Port & """/></appSettings></configuration>")
+        Dim Domain = AppDomain.CreateDomain("Settings", Nothing, Setup)
+        Try
+            Domain.DoCallBack(AddressOf StartInThisDomain)
+            Return Domain.GetData("Result")
+        Finally
+            AppDomain.Unload(Domain)
+            IO.File.Delete(Setup.ConfigurationFile)
+        End Try
+    End Function
+
+    <Fact> Public Sub StartReturnsTheCodeOfEachSettingsRule()
+        Assert.Equal(2, StartWith("", "8080"))
+        Assert.Equal(3, StartWith("abc", "8080"))
+        Assert.Equal(3, StartWith("127.0.0.1", "65535"))
+        Assert.Equal(4, StartWith("299.0.0.1", "8080"))
+    End Sub
+
+End Class
