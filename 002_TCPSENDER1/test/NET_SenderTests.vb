@@ -4,17 +4,25 @@ Imports System.Net.Sockets
 Imports Xunit
 
 ' Runs with no display: the library's message boxes then throw, and Start returns its code.
+' xunit makes a new instance for each test, so each gets its own listener and sender.
 Public Class NET_SenderTests
+    Implements IDisposable
 
     ' The receiving end, on the address and port that App.config gives.
-    Private Function Listen() As TcpListener
-        Dim Listener As New TcpListener(IPAddress.Parse(ConfigurationManager.AppSettings("IP")), CInt(ConfigurationManager.AppSettings("PORT")))
+    Private ReadOnly Listener As New TcpListener(IPAddress.Parse(ConfigurationManager.AppSettings("IP")), CInt(ConfigurationManager.AppSettings("PORT")))
+    Private ReadOnly Sender1 As New TCP_SENDER1.NET_Sender
+
+    Public Sub New()
         Listener.Start()
-        Return Listener
-    End Function
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Sender1.Abort()
+        Listener.Stop()
+    End Sub
 
     ' Start and TCP_Connect as Form1 calls them; returns the stream that the listener accepted.
-    Private Function Connect(ByVal Sender1 As TCP_SENDER1.NET_Sender, ByVal Listener As TcpListener) As NetworkStream
+    Private Function Connect() As NetworkStream
         Assert.Equal(0, Sender1.Start)
         Assert.Equal(0, Sender1.TCP_Connect())
         Dim Stream = Listener.AcceptTcpClient().GetStream()
@@ -23,54 +31,33 @@ Public Class NET_SenderTests
     End Function
 
     <Fact> Public Sub StartWithGoodSettingsReturnsZero()
-        Assert.Equal(0, New TCP_SENDER1.NET_Sender().Start)
+        Assert.Equal(0, Sender1.Start)
     End Sub
 
     <Fact> Public Sub ConnectReachesTheListener()
-        Dim Listener = Listen()
-        Dim Sender1 As New TCP_SENDER1.NET_Sender
-        Try
-            Assert.True(Connect(Sender1, Listener).CanRead)
-        Finally
-            Sender1.Abort()
-            Listener.Stop()
-        End Try
+        Assert.True(Connect().CanRead)
     End Sub
 
     <Fact> Public Sub WriteSendsFourLittleEndianBytes()
-        Dim Listener = Listen()
-        Dim Sender1 As New TCP_SENDER1.NET_Sender
-        Try
-            Dim Stream = Connect(Sender1, Listener)
-            Assert.Equal(0, Sender1.TCP_Write(1))
-            Assert.Equal(0, Sender1.TCP_Write(258))
-            Dim Received(7) As Byte
-            Dim Count = 0
-            Do While Count < 8
-                Count += Stream.Read(Received, Count, 8 - Count)
-            Loop
-            Assert.Equal(New Byte() {1, 0, 0, 0, 2, 1, 0, 0}, Received)
-        Finally
-            Sender1.Abort()
-            Listener.Stop()
-        End Try
+        Dim Stream = Connect()
+        Assert.Equal(0, Sender1.TCP_Write(1))
+        Assert.Equal(0, Sender1.TCP_Write(258))
+        Dim Received(7) As Byte
+        Dim Count = 0
+        Do While Count < 8
+            Count += Stream.Read(Received, Count, 8 - Count)
+        Loop
+        Assert.Equal(New Byte() {1, 0, 0, 0, 2, 1, 0, 0}, Received)
     End Sub
 
     <Fact> Public Sub AbortClosesTheLink()
-        Dim Listener = Listen()
-        Dim Sender1 As New TCP_SENDER1.NET_Sender
-        Try
-            Dim Stream = Connect(Sender1, Listener)
-            Sender1.Abort()
-            Assert.Equal(0, Stream.Read(New Byte(3) {}, 0, 4))
-            Assert.Equal(1, Sender1.TCP_Write(1))
-        Finally
-            Listener.Stop()
-        End Try
+        Dim Stream = Connect()
+        Sender1.Abort()
+        Assert.Equal(0, Stream.Read(New Byte(3) {}, 0, 4))
+        Assert.Equal(1, Sender1.TCP_Write(1))
     End Sub
 
     <Fact> Public Sub ConnectAndWriteOutOfOrderReturnOne()
-        Dim Sender1 As New TCP_SENDER1.NET_Sender
         Assert.Equal(1, Sender1.TCP_Connect())
         Assert.Equal(1, Sender1.TCP_Write(1))
     End Sub
