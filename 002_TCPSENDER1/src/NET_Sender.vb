@@ -29,23 +29,22 @@ New Text.RegularExpressions.Regex( _
         Dim e As Exception
         Config = System.Configuration.ConfigurationSettings.AppSettings
         ' Return codes: 0 ready, 1 no settings, 2 key missing, 3 key invalid, 4 client or address
-        ' failed. Codes 1 to 3 come back only if showing the message throws; once the box is
-        ' shown, Start ends returning Nothing.
+        ' failed. Codes 1 to 3 come back after the error box, also when showing it throws.
         If Config.Count = 0 Then
             Try
                 System.Windows.Forms.MessageBox.Show("Ошибка. Нет файла конфигурации " + vbCrLf + AppDomain.CurrentDomain.SetupInformation.ConfigurationFile + vbCrLf + _
                     "в каталоге " + vbCrLf + AppDomain.CurrentDomain.SetupInformation.ApplicationBase, "NET_Sender", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1, System.Windows.Forms.MessageBoxOptions.ServiceNotification)
             Catch e
-                Return 1
             End Try
+            Return 1
         ElseIf Len(Config("IP")) = 0 Or Len(Config("PORT")) = 0 Then
             Try
                 System.Windows.Forms.MessageBox.Show("Ошибка. В файле конфигурации " + vbCrLf + AppDomain.CurrentDomain.SetupInformation.ConfigurationFile + vbCrLf + _
                     "в каталоге " + vbCrLf + AppDomain.CurrentDomain.SetupInformation.ApplicationBase + vbCrLf + _
                     "Нет ключей - ""IP"" или ""PORT"" ", "NET_Sender", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1, System.Windows.Forms.MessageBoxOptions.ServiceNotification)
             Catch e
-                Return 2
             End Try
+            Return 2
         Else
             ' The pattern is not anchored, so a match anywhere in the text passes; IPAddress.Parse
             ' below makes the final check and leads to code 4.
@@ -63,8 +62,8 @@ New Text.RegularExpressions.Regex( _
                            "в каталоге " + vbCrLf + AppDomain.CurrentDomain.SetupInformation.ApplicationBase + vbCrLf + _
                            "Неверно заданы ключи - ""IP"" или ""PORT"" ", "NET_Sender", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1, System.Windows.Forms.MessageBoxOptions.ServiceNotification)
                 Catch e
-                    Return 3
                 End Try
+                Return 3
             End If
         End If
     End Function

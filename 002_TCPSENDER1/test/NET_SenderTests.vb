@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports Xunit
 
-' Runs with no display: the library's message boxes then throw, and Start returns its code.
+' Runs under a display (xvfb-run), where the library's message boxes show as they do for a user.
 ' xunit makes a new instance for each test, so each gets its own listener and sender.
 Public Class NET_SenderTests
     Implements IDisposable
@@ -63,8 +63,10 @@ Public Class NET_SenderTests
     End Sub
 
     ' Mono's RefreshSection reloads nothing, so each case runs Start in an AppDomain of its own
-    ' whose configuration file holds the case's IP and PORT.
+    ' whose configuration file holds the case's IP and PORT. A timer closes the error box as OK would.
     Private Shared Sub StartInThisDomain()
+        Dim Closer As New Windows.Forms.Timer With {.Interval = 500, .Enabled = True}
+        AddHandler Closer.Tick, Sub() If Windows.Forms.Application.OpenForms.Count > 0 Then Windows.Forms.Application.OpenForms(0).Close()
         AppDomain.CurrentDomain.SetData("Result", New TCP_SENDER1.NET_Sender().Start)
     End Sub
 
