@@ -12,7 +12,7 @@ Public Class NET_Sender
     Public Event MyEvent As EventHandler
     Private ValidIP As Text.RegularExpressions.Regex = _
 New Text.RegularExpressions.Regex( _
-"[1-2]\d{1,2}\.[1-2]?\d{1,2}\.[1-2]?\d{1,2}\.[1-2]?\d{1,2}")
+"[1-2]?\d{1,2}\.[1-2]?\d{1,2}\.[1-2]?\d{1,2}\.[1-2]?\d{1,2}")
 
     Dim ClientIP As IPAddress
     Dim TcpClient As TcpClient     'коннектор на стороне клиента
