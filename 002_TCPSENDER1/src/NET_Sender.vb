@@ -48,7 +48,7 @@ New Text.RegularExpressions.Regex( _
         Else
             ' The pattern is not anchored, so a match anywhere in the text passes; IPAddress.Parse
             ' below makes the final check and leads to code 4.
-            If Me.ValidIP.IsMatch(Config("IP")) And Val(Config("PORT")) < 65535 Then
+            If Me.ValidIP.IsMatch(Config("IP")) And Val(Config("PORT")) > 0 And Val(Config("PORT")) <= 65535 Then
                 Try
                     TcpClient = New TcpClient
                     ClientIP = System.Net.IPAddress.Parse(Config("IP"))

@@ -86,7 +86,7 @@ Public Class NET_SenderTests
     <Fact> Public Sub StartReturnsTheCodeOfEachSettingsRule()
         Assert.Equal(2, StartWith("", "8080"))
         Assert.Equal(3, StartWith("abc", "8080"))
-        Assert.Equal(3, StartWith("127.0.0.1", "65535"))
+        Assert.Equal(3, StartWith("127.0.0.1", "0"))
         Assert.Equal(0, StartWith("9.0.0.1", "8080"))
         Assert.Equal(4, StartWith("299.0.0.1", "8080"))
     End Sub
