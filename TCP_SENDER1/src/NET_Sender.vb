@@ -73,8 +73,7 @@ New Text.RegularExpressions.Regex( _
         If TcpClient Is Nothing Then Return 1
         Dim NetStream As NetworkStream
         Try
-            ' The address and port are read again from the settings, not taken from ClientIP;
-            ' CInt(Val("8080")) gives 8080.
+            ' The address and port are read again from the settings, not taken from ClientIP.
             TcpClient.Connect(System.Net.IPAddress.Parse(Config("IP")), CInt(Val(Config("PORT"))))
             NetStream = TcpClient.GetStream
             NetWriter = New IO.BinaryWriter(NetStream)
